@@ -126,7 +126,7 @@ Partial Public Class Form1
 			' Mistakes are judged only by repeated digits in a row, column or block; SolvedBoard
 			' is not compared.
 			If myGrid.isFull() Then
-				If Not myGrid.boardIsSolved() Then
+				If Not myGrid.boardIsSolved Then
 					solveGrid()
 				End If
 				' A correct finish after a hint gets only a message and a new puzzle at the same
@@ -290,6 +290,18 @@ Partial Public Class Form1
 			myGrid.Board(x, y) = selected
 		End If
 	End Sub '*** SUB UpdateBoardpos ****
+
+	'********************************************************************************************
+	' Name: Sub changePencilMark
+	' Inputs: x, y, z, value
+	' Outputs: none
+	' Calls: none
+	' Called by: PicBoard_mouseUp, arrayToPencilMarks
+	' Purpose: Sets pencil mark z of the square at x, y to value; the callers redraw the board
+	'********************************************************************************************
+	Private Sub changePencilMark(ByVal x As Integer, ByVal y As Integer, ByVal z As Integer, ByVal value As Boolean)
+		myGrid.PencilMarks(x, y, z) = value
+	End Sub '**** SUB changePencilMark ****
 
 	'********************************************************************************************
 	' Name: Sub updatePicBoard
@@ -550,7 +562,7 @@ Partial Public Class Form1
 	Private Sub mnuChooseSkin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuChooseSkin.Click
 		' add items to the list box
 		Me.lstSkins.Items.Clear()
-		Dim di As New IO.DirectoryInfo(gamePath + "skin files\")
+		Dim di As New IO.DirectoryInfo(gamePath + "Skin Files/")
 		Dim aryFi As IO.FileInfo() = di.GetFiles()
 		Dim fi As IO.FileInfo
 		For Each fi In aryFi
@@ -605,7 +617,7 @@ Partial Public Class Form1
 		Dim rect As Rectangle
 		Dim skinbmp As Bitmap
 		Try
-			skinbmp = New Bitmap(gamePath + "Skin Files\" & Me.lstSkins.SelectedItem.ToString)
+			skinbmp = New Bitmap(gamePath + "Skin Files/" & Me.lstSkins.SelectedItem.ToString)
 		Catch ex As Exception
 			' Anything that fails to load as an image, including the blank entry, gets an empty
 			' 275 by 125 bitmap, so the preview shows a blank tile instead of an error.

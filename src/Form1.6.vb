@@ -635,7 +635,7 @@ L02:
 
 
     Public Sub getRandomScrollingImage()
-        Dim doFi As New DirectoryInfo(gamePath & "skin files\win files\")
+        Dim doFi As New DirectoryInfo(gamePath & "Skin Files/win files/")
         Dim faFi() As FileInfo
         Dim maxFiles As Integer
         Dim e2 As String
@@ -648,7 +648,7 @@ L02:
         maxFiles = UBound(faFi) + 1
         Randomize()
         e2 = faFi(CInt(Int(Rnd() * maxFiles))).Name
-        filePath = gamePath & "skin files\win files\" & e2
+        filePath = gamePath & "Skin Files/win files/" & e2
 
         'set it as the scrolling img
         convertBitmapToArray(filePath)

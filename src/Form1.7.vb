@@ -216,6 +216,11 @@ Partial Public Class Form1
         mnuFifteenMinutes.Checked = False
     End Sub
 
+    'Switches the value of the checkmark of a menu item
+    Private Sub switchChecked(ByVal item As MenuItem)
+        item.Checked = Not item.Checked
+    End Sub
+
     'Switches the value of the checkmark
     Private Sub mnuSaveOnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSaveOnExit.Click
         switchChecked(mnuSaveOnExit)

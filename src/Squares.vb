@@ -14,8 +14,8 @@ Public Class Squares
     Public PencilArray(9, 1, 1) As Bitmap 'the squares for pencil marks 1-9 for each of 2x2 tiles
     Public Sub New(ByVal skinFileName As String)
         Dim thePathOfTheRunningProgram As String = System.Reflection.Assembly.GetExecutingAssembly().Location
-        ' Keeps the trailing backslash so folder and file names can be appended directly.
-        gamePath = thePathOfTheRunningProgram.Substring(0, thePathOfTheRunningProgram.LastIndexOf("\") + 1)
+        ' Keeps the trailing separator so folder and file names can be appended directly.
+        gamePath = thePathOfTheRunningProgram.Substring(0, thePathOfTheRunningProgram.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
 
         Dim x, y, z As Integer
 
@@ -24,7 +24,7 @@ Public Class Squares
 
         Dim skin As Bitmap
         Try
-            skin = New Bitmap(gamePath & "Skin Files\" & skinFileName)
+            skin = New Bitmap(gamePath & "Skin Files/" & skinFileName)
         Catch ex As Exception
             ' 275x100 is exactly 11x4 tiles of 25 pixels, so every tile still gets created, blank,
             ' when the skin cannot be loaded.
