@@ -21,6 +21,72 @@ Partial Public Class Form1
 
 #Region "Menu Click Event Handlers"
 
+    Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click
+        Me.Close()
+    End Sub
+
+    Private Sub mnuAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
+        MsgBox("SuperDoku" & vbCrLf & "Version " & version, MsgBoxStyle.Information, "About SuperDoku")
+    End Sub
+
+    'Switches the value of the checkmark and redraws every square in its new style
+    Private Sub mnuBoldSelected_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBoldSelected.Click
+        switchChecked(mnuBoldSelected)
+        mySettings.boldSelected = mnuBoldSelected.Checked
+        updatePicBoard(True)
+    End Sub
+
+    Private Sub mnuBoldOriginalGame_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBoldOriginalGame.Click
+        switchChecked(mnuBoldOriginalGame)
+        mySettings.boldOriginalGame = mnuBoldOriginalGame.Checked
+        updatePicBoard(True)
+    End Sub
+
+    Private Sub mnuClearPencilMarks_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuClearPencilMarks.Click
+        For x As Integer = 0 To 8
+            For y As Integer = 0 To 8
+                For z As Integer = 1 To 9
+                    myGrid.PencilMarks(x, y, z) = False
+                Next
+            Next
+        Next
+        updatePicBoard(False)
+    End Sub
+
+    'Takes the puzzle back to its original squares
+    Private Sub mnuResetSudoku_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuResetSudoku.Click
+        For x As Integer = 0 To 8
+            For y As Integer = 0 To 8
+                If myGrid.BoardPosIsEditable(x, y) Then
+                    myGrid.Board(x, y) = 0
+                    For z As Integer = 1 To 9
+                        myGrid.PencilMarks(x, y, z) = False
+                    Next
+                End If
+            Next
+        Next
+        updatePicBoard(False)
+    End Sub
+
+    'Empties the board so the user can enter a puzzle of their own
+    Private Sub mnuClearSudoku_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuClearSudoku.Click
+        Init_Sudoku()
+        myGrid.boardIsSolved = False
+        updatePicBoard(True)
+    End Sub
+
+    'The squares now filled in become the fixed squares of a new game
+    Private Sub mnuBurnGridAsNewGame_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBurnGridAsNewGame.Click
+        For x As Integer = 0 To 8
+            For y As Integer = 0 To 8
+                myGrid.BoardPosIsEditable(x, y) = (myGrid.Board(x, y) = 0)
+            Next
+        Next
+        myGrid.boardIsSolved = False
+        usedHint = False
+        updatePicBoard(True)
+    End Sub
+
 
     Private Sub mnuSaveAsGrid1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSaveAsGrid1.Click
         saveGrid(1)

@@ -924,4 +924,19 @@ Partial Public Class Form1
         updatePicChoices()
     End Sub '**** SUB Form1_Load ****
 
+    '********************************************************************************************
+    ' Name: Sub Form1_Deactivate
+    ' Inputs: Object sender, EventArgs e
+    ' Outputs: none
+    ' Calls: saveSettings, saveGrid
+    ' Called by: the form, when the user leaves or closes it
+    ' Purpose: Keeps the settings and, with Save on Exit, the grid of the current slot
+    '********************************************************************************************
+    Private Sub Form1_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Deactivate
+        saveSettings()
+        If mySettings.saveOnExit Then
+            saveGrid(mySettings.saveIndex)
+        End If
+    End Sub '**** SUB Form1_Deactivate ****
+
 End Class

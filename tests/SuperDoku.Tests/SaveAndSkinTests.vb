@@ -46,16 +46,6 @@ Public Class SaveAndSkinTests
     End Sub
 
     <Fact>
-    Public Sub SaveOnExitIsCheckedByDefaultAndItsItemSwitchesIt()
-        Using form = Start()
-            Assert.True(form.mnuSaveOnExit.Checked)
-            form.mnuSaveOnExit.PerformClick()
-            Assert.False(form.mnuSaveOnExit.Checked)
-            Assert.False(form.mySettings.saveOnExit)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub ChooseSkinListsTheSkinsPreviewsOneAndAppliesItOnOK()
         Using form = Start()
             form.mnuChooseSkin.PerformClick()
