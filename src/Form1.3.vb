@@ -163,10 +163,10 @@ Partial Public Class Form1
 	' Outputs: none
 	' Calls: updateCrayonMarks
 	' Called by: From the movement of the mouse
-	' Purpose: Updates the crayon marks if the Crayon is being used
+	' Purpose: Updates the crayon marks if the Crayon is being used and the mouse button is held
 	'********************************************************************************************
 	Private Sub picBoard_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picBoard.MouseMove
-		If Crayon.Pushed Then
+		If Crayon.Pushed And e.Button = MouseButtons.Left Then
 			updateCrayonMarks(e.X, e.Y)
 		End If
 	End Sub '**** SUB picBoard_MouseMove ****
