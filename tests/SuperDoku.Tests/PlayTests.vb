@@ -12,9 +12,14 @@ Public Class PlayTests
             Assert.True(form.gamePath.EndsWith(IO.Path.DirectorySeparatorChar))
             ' a skin that did not load leaves every tile blank
             Assert.NotEqual(0, form.mySquares.getSquare(1, 0).GetPixel(0, 0).ToArgb())
-            Dim given As Point = Cells(form, True)(0)
-            Dim tile As Bitmap = form.mySquares.getSquare(form.myGrid.Board(given.X, given.Y), 0)
-            Assert.Contains(tile.GetPixel(0, 0), Runner.Tile(form, given))
+            ' a given not of the selected digit is drawn as its plain tile on one of the two backgrounds
+            Dim given As Point = Cells(form, True).Find(Function(c) form.myGrid.Board(c.X, c.Y) <> form.selected)
+            Dim drawn As Color() = Runner.Tile(form, given)
+            Assert.Contains(drawn, Function(pixel) pixel.R < 100)
+            Assert.True({0, 1}.Any(Function(background)
+                                       Dim tile As Bitmap = form.mySquares.getSquare(form.myGrid.Board(given.X, given.Y), background)
+                                       Return Enumerable.Range(0, 625).All(Function(n) tile.GetPixel(n Mod 25, n \ 25) = drawn(n))
+                                   End Function))
         End Using
     End Sub
 
