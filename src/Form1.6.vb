@@ -32,6 +32,8 @@ L01:    K = 1
                 q = q + 1
                 If q > GNum Then GoTo L02
             Loop
+            ' A wrong guess can leave a position with no candidate: no move is made here then.
+            If Len(Grid(q)) = 0 Then Exit Function
             i3 = Len(Grid(q))
             Grid(q) = Mid$(Grid(q), K, 1)
             SetGrid(q)
@@ -320,10 +322,12 @@ L02:
                 If HintOn And (Len(StartGrid(Position)) = 0) Then
                     Select Case UCase(RCB)
                         Case ""
-                            RC(0) = sRow
-                            RC(1) = sCol
-                            RC(2) = Int(PosValue)
-                            GotHint = True
+                            If Len(PosValue) = 1 Then
+                                RC(0) = sRow
+                                RC(1) = sCol
+                                RV = PosValue
+                                GotHint = True
+                            End If
                         Case Else
                     End Select
                 End If
@@ -351,7 +355,7 @@ L02:
                             If Len(PosValue) = 1 Then
                                 RC(0) = sRow
                                 RC(1) = sCol
-                                RC(2) = Int(PosValue)
+                                RV = PosValue
                                 GotHint = True
                             End If
                         Case Else
@@ -366,7 +370,7 @@ L02:
                 If HintOn Then
                     RC(0) = sRow
                     RC(1) = sCol
-                    RC(2) = Int(Ext1)
+                    RV = Ext1
                     GotHint = True
                 End If
 
@@ -525,6 +529,7 @@ L02:
         temp = UseGuessing
         UseGuessing = False
         Call SolveSudoku()
+        UseGuessing = temp
 
         If Not GotHint Then
             MsgBox("I'm sorry, but I don't have any hints")
@@ -534,7 +539,6 @@ L02:
             ' = 5 and RV = "7" give "427". Each part must be one digit, so this needs a 9-wide
             ' board.
             solutionPosition = (RC(1) - 1) & (RC(0) - 1) & RV
-            UseGuessing = temp
             MakeLog(0, "", 1, "1")
             HintOn = False
             GotHint = False

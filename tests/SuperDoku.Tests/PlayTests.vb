@@ -117,6 +117,44 @@ Public Class PlayTests
     End Sub
 
     <Fact>
+    Public Sub SolveGoesOnPastAGuessThatLeavesASquareWithNoCandidate()
+        Const puzzle As String = "5...7...3.89..1....4..9...5...7.....6...4.39.....1.8....8....39.3..6.1...6...45.."
+        Using form = Start()
+            form.Init_Solver()
+            For n As Integer = 1 To 81
+                If puzzle(n - 1) <> "."c Then form.DefGrid(n, puzzle(n - 1))
+            Next
+            Assert.True(form.SolveSudoku())
+            Assert.Equal("526478913789531426143296785894753261615842397372619854458127639237965148961384572",
+                         String.Concat(form.Grid.Skip(1)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HintAfterHintOnTheBooksHarderPuzzleGivesTheSolutionsDigits()
+        Const solution As String = "265318974438957621971462583583291746647583219129746358394875162712634895856129437"
+        Using form = Start()
+            ' the board as mnuHint_Click hands it to the solver, with each hint's digit placed
+            Dim line As String = form.GetKeyVal(6, 11)
+            Dim board(8, 8) As Integer
+            For n As Integer = 0 To 80
+                If line(n) <> "x"c Then board(n Mod 9, n \ 9) = AscW(line(n)) - 71
+            Next
+            For hint As Integer = 1 To 16
+                form.Init_Solver()
+                For n As Integer = 0 To 80
+                    If board(n Mod 9, n \ 9) <> 0 Then form.DefGrid(n + 1, CStr(board(n Mod 9, n \ 9)))
+                Next
+                Dim found As String = form.Get_Hint()
+                Dim x As Integer = Val(found(0)), y As Integer = Val(found(1))
+                Assert.Equal(0, board(x, y))
+                Assert.Equal(solution(y * 9 + x), found(2))
+                board(x, y) = Val(found(2))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HintBlinksASquareThenFillsItWithTheSolution()
         Using form = Start(SettingsText(nonSpoilerHints:=False))
             Dim before As Integer(,) = Snapshot(form)
