@@ -42,7 +42,6 @@ Partial Public Class Form1
             For p = 2 To 4
                 ReDim Setmap(GWidth, GWidth)
                 c = 0
-                UnitFlag = False
                 ReDim targuess(GWidth)
                 ' Groups the symbols that occur in exactly p cells by their first cell. Setmap(k,
                 ' 0) is the member count of group k, Setmap(k, 1..) are BString positions, and c
@@ -78,6 +77,7 @@ Partial Public Class Form1
                     ' also checks that the full cell lists are equal, not just their first
                     ' entries.
                     If Setmap(i, 0) = p Then
+                        UnitFlag = False
                         'We have a potential Hidden Set so 
                         'pull each cell together to test
                         For k = 1 To p
@@ -173,7 +173,6 @@ Partial Public Class Form1
             For p = 2 To 4
                 ReDim Setmap(GWidth, GWidth)
                 c = 0
-                UnitFlag = False
                 ReDim targuess(GWidth)
                 For x = 1 To GWidth
                     If Scell(x, 0) = p Then
@@ -200,6 +199,7 @@ Partial Public Class Form1
                 Next x
                 For j = 1 To c
                     If Setmap(j, 0) = p Then
+                        UnitFlag = False
                         'We have a potential Hidden Set so 
                         'pull each cell together to test
                         For k = 1 To p
@@ -280,7 +280,6 @@ Partial Public Class Form1
             For p = 2 To 4
                 ReDim Setmap(GWidth, GWidth)
                 c = 0
-                UnitFlag = False
                 ReDim targuess(GWidth)
                 For x = 1 To GWidth
                     If Scell(x, 0) = p Then
@@ -307,6 +306,7 @@ Partial Public Class Form1
                 Next x
                 For j = 1 To c
                     If Setmap(j, 0) = p Then
+                        UnitFlag = False
                         'We have a potential Hidden Set so 
                         'pull each cell together to test
                         For k = 1 To p

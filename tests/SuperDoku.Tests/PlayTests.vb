@@ -131,6 +131,26 @@ Public Class PlayTests
     End Sub
 
     <Fact>
+    Public Sub SolveFindsAHiddenPairAfterRejectingAnotherPairInTheSameColumnRowOrBox()
+        Using form = Start()
+            For unit As Integer = 0 To 2
+                ' the unit's squares in the order of Cell(): a column, a row, then a box
+                Dim squares As Integer() = Enumerable.Range(0, 9).Select(Function(k) If(unit = 0, form.Cell(k, 4, 0), form.Cell(4, k, unit - 1))).ToArray()
+                form.Init_Solver()
+                ' 1 and 2 share only their first square, and 3 and 4 fit squares 1 and 5 alone
+                Dim candidates As String() = {"12", "34", "", "", "1", "34", "", "", "2"}
+                For k As Integer = 0 To 8
+                    form.Grid(squares(k)) = candidates(k) & "56789"
+                Next
+                form.UseGuessing = False
+                form.SolveSudoku()
+                Assert.Equal("34", form.Grid(squares(1)))
+                Assert.Equal("34", form.Grid(squares(5)))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HintAfterHintOnTheBooksHarderPuzzleGivesTheSolutionsDigits()
         Const solution As String = "265318974438957621971462583583291746647583219129746358394875162712634895856129437"
         Using form = Start()
