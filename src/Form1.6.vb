@@ -61,12 +61,12 @@ L01:    K = 1
         Loop
         Hint = ""
         GotHint = False
-        ' A position that was open before guessing becomes the hint only if each TryGrid(1 .. i3,
-        ' j) holds a single candidate equal to Grid(j).
+        ' A position that was open before guessing becomes the hint only if each TryGrid(1 .. i3 -
+        ' 1, j) holds a single candidate equal to Grid(j), the last branch.
         For j = 1 To GNum
             If Len(TryGrid(0, j)) > 1 Then
                 b = True
-                For i2 = 1 To i3
+                For i2 = 1 To i3 - 1
                     If Len(TryGrid(i2, j)) > 1 Then
                         b = False
                         Exit For

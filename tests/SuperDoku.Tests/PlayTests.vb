@@ -151,6 +151,22 @@ Public Class PlayTests
     End Sub
 
     <Fact>
+    Public Sub SolveTakesTheDigitThatEachCandidateOfTheFirstOpenSquareLeadsTo()
+        Using form = Start()
+            form.Init_Solver()
+            ' in the top left box: square 1 is 3 or 4; either way square 11 can only be 7
+            form.Grid(1) = "34"
+            form.Grid(2) = "36"
+            form.Grid(10) = "46"
+            form.Grid(11) = "67"
+            form.UseGuessing = False
+            form.SolveSudoku()
+            Assert.Equal("7", form.Grid(11))
+            Assert.Equal("34", form.Grid(1))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HintAfterHintOnTheBooksHarderPuzzleGivesTheSolutionsDigits()
         Const solution As String = "265318974438957621971462583583291746647583219129746358394875162712634895856129437"
         Using form = Start()
