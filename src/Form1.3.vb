@@ -1334,7 +1334,7 @@ Partial Public Class Form1
 													LastSelect = LastSelect + 1   ' increment selected guess
 													' index of selected guess > number of possible guesses
 													If LastSelect = counter3 Then
-														LastSelect = 1
+														LastSelect = 0
 														' reset exhausted guesses
 														' and make a new guess on the next square
 														LastEmpty = LastEmpty + 1

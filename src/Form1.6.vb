@@ -402,8 +402,8 @@ L02:
             ' InStr gives 0 for a value not in BString, and any count at Valid(0) fails the check.
             Valid(InStr(BString, Grid(i))) += 1
             ' Counts are cumulative. After row n, every digit must have been seen exactly n times,
-            ' which holds only if each row so far has each digit once. Columns and boxes are not
-            ' counted.
+            ' which holds only if each row so far has each digit once. Columns and boxes are
+            ' checked below.
             If i Mod GWidth = 0 Then
                 SolvRow += 1
                 If Valid(0) <> 0 Then Exit Function
@@ -411,6 +411,19 @@ L02:
                     If Valid(j) <> SolvRow Then Exit Function
                 Next j
             End If
+        Next i
+        ' A wrong guess can leave a column or box with a symbol twice, or a position empty.
+        Dim sCol, sBox As String
+        For i = 0 To GWmin1
+            sCol = ""
+            sBox = ""
+            For j = 0 To GWmin1
+                sCol = sCol & Grid(Cell(j, i, 0))
+                sBox = sBox & Grid(Cell(i, j, 1))
+            Next j
+            For j = 1 To GWidth
+                If InStr(sCol, Mid(BString, j, 1)) = 0 Or InStr(sBox, Mid(BString, j, 1)) = 0 Then Exit Function
+            Next j
         Next i
         IsSolved = True
     End Function

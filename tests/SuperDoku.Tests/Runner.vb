@@ -98,6 +98,24 @@ Friend Module Runner
         Return True
     End Function
 
+    ' Hands a puzzle of 81 characters, row by row with "." for an empty square, to the solver as
+    ' solveGrid does
+    Friend Sub HandToSolver(ByVal form As Form1, ByVal puzzle As String)
+        form.Init_Solver()
+        For n As Integer = 1 To 81
+            If puzzle(n - 1) <> "."c Then form.DefGrid(n, puzzle(n - 1))
+        Next
+    End Sub
+
+    ' Such a string as a board indexed (column, row), with 0 for an empty square
+    Friend Function Board(ByVal squares As String) As Integer(,)
+        Dim values(8, 8) As Integer
+        For n As Integer = 0 To 80
+            values(n Mod 9, n \ 9) = Val(squares(n))
+        Next
+        Return values
+    End Function
+
     ' The tile of square cell as drawn on the board
     Friend Function Tile(ByVal form As Form1, ByVal cell As Point) As Color()
         Dim pixels As New List(Of Color)
