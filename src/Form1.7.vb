@@ -151,9 +151,6 @@ Partial Public Class Form1
 
         'set saveIndex to what the user clicked
         mySettings.saveIndex = index
-        ' These run before the write, so after a failed write changedSinceSave is still False and
-        ' the slot is still checked.
-        changedSinceSave = False
 
         'put a checkmark next to the name of the saved grid
         updateSaveAndLoadChecked()
@@ -162,9 +159,11 @@ Partial Public Class Form1
         Try
             ' gamePath is concatenated as it is, so it must end with a path separator. Slot 3 then
             ' maps to gamePath followed by "Grid3.txt". StreamWriter replaces any existing file.
-            Dim myFile As New IO.StreamWriter(gamePath + "Grid" + mySettings.saveIndex.ToString + ".txt")
-            myFile.Write(myGrid.ToString)
-            myFile.Close()
+            Using myFile As New IO.StreamWriter(gamePath + "Grid" + mySettings.saveIndex.ToString + ".txt")
+                myFile.Write(myGrid.ToString)
+            End Using
+            ' Only a write that succeeded clears changedSinceSave.
+            changedSinceSave = False
         Catch
             MsgBox("Error writing to Grid" + CStr(mySettings.saveIndex) + ".txt. Try reinstalling the program.")
         End Try
@@ -212,9 +211,9 @@ Partial Public Class Form1
 
         'load grid
         Try
-            Dim myFile As New System.IO.StreamReader(gamePath + "Grid" + mySettings.saveIndex.ToString + ".txt")
-            myGrid = New Grid(myFile.ReadToEnd())
-            myFile.Close()
+            Using myFile As New System.IO.StreamReader(gamePath + "Grid" + mySettings.saveIndex.ToString + ".txt")
+                myGrid = New Grid(myFile.ReadToEnd())
+            End Using
 
             updateLevelChecked(myGrid.Level)
 
@@ -306,9 +305,9 @@ Partial Public Class Form1
     'Save Settings 
     Private Sub saveSettings()
         Try
-            Dim myFile As New IO.StreamWriter(gamePath + "Settings.txt")
-            myFile.Write(mySettings.ToString)
-            myFile.Close()
+            Using myFile As New IO.StreamWriter(gamePath + "Settings.txt")
+                myFile.Write(mySettings.ToString)
+            End Using
         Catch
             MsgBox("Error writing to Settings.txt. Try reinstalling the program.")
         End Try
@@ -318,17 +317,17 @@ Partial Public Class Form1
     'Load Settings
     Private Sub loadSettings()
         Try
-            Dim myFile As New System.IO.StreamReader(gamePath + "Settings.txt")
-            mySettings = New Settings(myFile.ReadToEnd)
-            myFile.Close()
+            Using myFile As New System.IO.StreamReader(gamePath + "Settings.txt")
+                mySettings = New Settings(myFile.ReadToEnd)
+            End Using
         Catch
             Try
-                Dim myFile As New System.IO.StreamReader(gamePath + "Settings.txt")
-                ' If the file cannot be parsed as it stands, the same text is read again with
-                ' ",False" appended as one more trailing field. If that also throws, or the file
-                ' cannot be opened, default settings are used.
-                mySettings = New Settings(myFile.ReadToEnd + ",False")
-                myFile.Close()
+                Using myFile As New System.IO.StreamReader(gamePath + "Settings.txt")
+                    ' If the file cannot be parsed as it stands, the same text is read again with
+                    ' ",False" appended as one more trailing field. If that also throws, or the
+                    ' file cannot be opened, default settings are used.
+                    mySettings = New Settings(myFile.ReadToEnd + ",False")
+                End Using
             Catch
                 mySettings = New Settings
             End Try
