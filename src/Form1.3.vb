@@ -632,6 +632,8 @@ Partial Public Class Form1
 		rect = MakeRect(25 * CInt((Rnd() * 8 + 1)), 0, 25, 25)
 		gr = Graphics.FromImage(bmp)
 		gr.DrawImage(skinbmp, 0, 0, rect, GraphicsUnit.Pixel)
+		gr.Dispose()
+		skinbmp.Dispose()
 		Me.picSkinPreview.Image = bmp
 	End Sub
 

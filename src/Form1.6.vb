@@ -755,6 +755,7 @@ L02:
                 End If
             Next y
         Next x
+        bmp.Dispose()
 
     End Sub
 

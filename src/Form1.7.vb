@@ -563,6 +563,8 @@ Partial Public Class Form1
             crayonMarksGraphics.DrawLine(pen, oldCrayonX, oldCrayonY + 1, x, y + 1)
         End If
 
+        pen.Dispose()
+
         '----- figure out which one is less.
         Dim newXLoc As Integer
         If oldCrayonX > x Then

@@ -37,8 +37,10 @@ Public Class Squares
                 targetRect = MakeRect(25 * x, 25 * y, 25, 25)
                 g = Graphics.FromImage(SquaresArray(x, y))
                 g.DrawImage(skin, 0, 0, targetRect, System.Drawing.GraphicsUnit.Pixel)
+                g.Dispose()
             Next
         Next
+        skin.Dispose()
 
         Dim backgroundSquareY As Integer = 0
         Dim backgroundSquareX As Integer = 0
@@ -68,6 +70,7 @@ Public Class Squares
                     ' The four combinations read rows 0-3 of column 0: row = backgroundSquareY + 2
                     ' * backgroundSquareX.
                     g.DrawImage(SquaresArray(0, (backgroundSquareY + 2 * backgroundSquareX)), 0, 0, targetRect, System.Drawing.GraphicsUnit.Pixel)
+                    g.Dispose()
                 Next
             Next
         Next
