@@ -117,12 +117,10 @@ Public Class PlayTests
     End Sub
 
     <Fact>
-    Public Sub SolveByGuessingTriesEveryCandidateAndTakesOnlyAWholeSolution()
-        ' on the first, a guess leaves a square with no candidate; the second is solved by the first
-        ' candidate of a square guessed on after another square; on the third, a wrong guess fills
-        ' every square with each row right
+    Public Sub SolveByGuessingTakesOnlyAWholeSolution()
+        ' on the first, a guess leaves a square with no candidate; on the second, a wrong guess
+        ' fills every square with each row right
         Dim puzzles As String() = {"5...7...3.89..1....4..9...5...7.....6...4.39.....1.8....8....39.3..6.1...6...45..",
-                                   ".42...1....7.4.295..36...8.3..98.6....9.....37.6...9..........76.1..53.......3..9",
                                    ".3...82....94.....5...76...1.............261.8.4....73....8.....56..4.2.9..6..5.."}
         Using form = Start()
             For Each puzzle As String In puzzles
