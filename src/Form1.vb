@@ -41,7 +41,7 @@ Partial Public Class Form1
     Friend WithEvents transitionTimer As System.Windows.Forms.Timer
     Friend WithEvents mnuBeginner As System.Windows.Forms.MenuItem
     Friend WithEvents mnuSaveAs As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuLoad As System.Windows.Forms.MenuItem
     Friend WithEvents mnuLoadGrid1 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuLoadGrid2 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuLoadGrid3 As System.Windows.Forms.MenuItem
@@ -54,11 +54,11 @@ Partial Public Class Form1
     Friend WithEvents mnuSaveAsGrid5 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAutoSave As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem5 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem6 As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem7 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.MenuItem
     Friend WithEvents mnuOneMinute As System.Windows.Forms.MenuItem
     Friend WithEvents mnuFiveMinutes As System.Windows.Forms.MenuItem
     Friend WithEvents mnuTenMinutes As System.Windows.Forms.MenuItem
@@ -100,13 +100,13 @@ Partial Public Class Form1
         Me.mnuSaveAsGrid3 = New System.Windows.Forms.MenuItem
         Me.mnuSaveAsGrid4 = New System.Windows.Forms.MenuItem
         Me.mnuSaveAsGrid5 = New System.Windows.Forms.MenuItem
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem
+        Me.mnuLoad = New System.Windows.Forms.MenuItem
         Me.mnuLoadGrid1 = New System.Windows.Forms.MenuItem
         Me.mnuLoadGrid2 = New System.Windows.Forms.MenuItem
         Me.mnuLoadGrid3 = New System.Windows.Forms.MenuItem
         Me.mnuLoadGrid4 = New System.Windows.Forms.MenuItem
         Me.mnuLoadGrid5 = New System.Windows.Forms.MenuItem
-        Me.MenuItem4 = New System.Windows.Forms.MenuItem
+        Me.mnuAutoSave = New System.Windows.Forms.MenuItem
         Me.mnuDontAutoSave = New System.Windows.Forms.MenuItem
         Me.mnuOneMinute = New System.Windows.Forms.MenuItem
         Me.mnuFiveMinutes = New System.Windows.Forms.MenuItem
@@ -129,7 +129,7 @@ Partial Public Class Form1
         Me.mnuBoldOriginalGame = New System.Windows.Forms.MenuItem
         Me.MenuItem7 = New System.Windows.Forms.MenuItem
         Me.mnuChooseSkin = New System.Windows.Forms.MenuItem
-        Me.MenuItem8 = New System.Windows.Forms.MenuItem
+        Me.mnuHelp = New System.Windows.Forms.MenuItem
         Me.mnuAbout = New System.Windows.Forms.MenuItem
         Me.CrayonMenu = New System.Windows.Forms.ContextMenu
         Me.mnuRed = New System.Windows.Forms.MenuItem
@@ -170,12 +170,12 @@ Partial Public Class Form1
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuFile, Me.mnuTools, Me.mnuOptions, Me.MenuItem8})
+        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuFile, Me.mnuTools, Me.mnuOptions, Me.mnuHelp})
         '
         'mnuFile
         '
         Me.mnuFile.Index = 0
-        Me.mnuFile.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuCreate, Me.MenuItem2, Me.mnuResetSudoku, Me.mnuClearSudoku, Me.mnuBurnGridAsNewGame, Me.MenuItem3, Me.mnuSaveAs, Me.MenuItem1, Me.MenuItem4, Me.mnuSaveOnExit, Me.MenuItem5, Me.mnuExit})
+        Me.mnuFile.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuCreate, Me.MenuItem2, Me.mnuResetSudoku, Me.mnuClearSudoku, Me.mnuBurnGridAsNewGame, Me.MenuItem3, Me.mnuSaveAs, Me.mnuLoad, Me.mnuAutoSave, Me.mnuSaveOnExit, Me.MenuItem5, Me.mnuExit})
         Me.mnuFile.Text = "&File"
         '
         'mnuCreate
@@ -288,11 +288,11 @@ Partial Public Class Form1
         Me.mnuSaveAsGrid5.Index = 4
         Me.mnuSaveAsGrid5.Text = "Grid &5"
         '
-        'MenuItem1
+        'mnuLoad
         '
-        Me.MenuItem1.Index = 7
-        Me.MenuItem1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuLoadGrid1, Me.mnuLoadGrid2, Me.mnuLoadGrid3, Me.mnuLoadGrid4, Me.mnuLoadGrid5})
-        Me.MenuItem1.Text = "&Load"
+        Me.mnuLoad.Index = 7
+        Me.mnuLoad.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuLoadGrid1, Me.mnuLoadGrid2, Me.mnuLoadGrid3, Me.mnuLoadGrid4, Me.mnuLoadGrid5})
+        Me.mnuLoad.Text = "&Load"
         '
         'mnuLoadGrid1
         '
@@ -319,11 +319,11 @@ Partial Public Class Form1
         Me.mnuLoadGrid5.Index = 4
         Me.mnuLoadGrid5.Text = "Grid &5"
         '
-        'MenuItem4
+        'mnuAutoSave
         '
-        Me.MenuItem4.Index = 8
-        Me.MenuItem4.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuDontAutoSave, Me.mnuOneMinute, Me.mnuFiveMinutes, Me.mnuTenMinutes, Me.mnuFifteenMinutes})
-        Me.MenuItem4.Text = "&Auto Save"
+        Me.mnuAutoSave.Index = 8
+        Me.mnuAutoSave.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuDontAutoSave, Me.mnuOneMinute, Me.mnuFiveMinutes, Me.mnuTenMinutes, Me.mnuFifteenMinutes})
+        Me.mnuAutoSave.Text = "&Auto Save"
         '
         'mnuDontAutoSave
         '
@@ -442,11 +442,11 @@ Partial Public Class Form1
         Me.mnuChooseSkin.Index = 3
         Me.mnuChooseSkin.Text = "Choose S&kin..."
         '
-        'MenuItem8
+        'mnuHelp
         '
-        Me.MenuItem8.Index = 3
-        Me.MenuItem8.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuAbout})
-        Me.MenuItem8.Text = "&Help"
+        Me.mnuHelp.Index = 3
+        Me.mnuHelp.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuAbout})
+        Me.mnuHelp.Text = "&Help"
         '
         'mnuAbout
         '
