@@ -820,7 +820,7 @@ Partial Public Class Form1
 	' Inputs: int level - the level to create the new puzzle (determines prefilled squares)
 	' Outputs: none
 	' Calls: Many - all the initialization functions, GetField, etc.
-	' Called by: Form1_Load(), mnuNewPuzzle_Click()
+	' Called by: Form1_Load, the difficulty menu items, PicBoard_mouseUp, youWinSequence
 	' Purpose: Creates a new puzzle in the myGrid structure in accordance to the specified level.
 	'********************************************************************************************
 	Private Sub createNewGrid(ByVal level As Integer)

@@ -652,20 +652,20 @@ L02:
 
 
     Public Sub getRandomScrollingImage()
-        Dim doFi As New DirectoryInfo(gamePath & "Skin Files/win files/")
-        Dim faFi() As FileInfo
+        Dim winFolder As New DirectoryInfo(gamePath & "Skin Files/win files/")
+        Dim winFiles() As FileInfo
         Dim maxFiles As Integer
-        Dim e2 As String
+        Dim fileName As String
         Dim filePath As String
 
         'get all files in the folder
-        faFi = doFi.GetFiles
+        winFiles = winFolder.GetFiles
 
         'get a random index between 0 and number of files - 1
-        maxFiles = UBound(faFi) + 1
+        maxFiles = UBound(winFiles) + 1
         Randomize()
-        e2 = faFi(CInt(Int(Rnd() * maxFiles))).Name
-        filePath = gamePath & "Skin Files/win files/" & e2
+        fileName = winFiles(CInt(Int(Rnd() * maxFiles))).Name
+        filePath = gamePath & "Skin Files/win files/" & fileName
 
         'set it as the scrolling img
         convertBitmapToArray(filePath)
@@ -861,33 +861,33 @@ L02:
         ' The reader is opened outside the Try, so a missing file raises here and never reaches
         ' the message below.
         Dim sr As StreamReader = New StreamReader(gamePath & "transitions.txt")
-        Dim e As String
-        Dim tS() As String
+        Dim fileText As String
+        Dim transitions() As String
         Dim randomNum As Integer
-        Dim tText As String
-        Dim tWords() As String
+        Dim transitionText As String
+        Dim orders() As String
         Dim x, y As Integer
 
         Try
-            e = sr.ReadToEnd()
-            e = e.Replace(vbCrLf, "")
+            fileText = sr.ReadToEnd()
+            fileText = fileText.Replace(vbCrLf, "")
             ' Drops a leading zero after each comma, so ",05" becomes ",5".
-            e = e.Replace(",0", ",")
-            tS = Split(e, "#")
+            fileText = fileText.Replace(",0", ",")
+            transitions = Split(fileText, "#")
 
             Randomize()
             ' Rnd() * (UBound - 1) + 1 lies in [1, UBound), and CInt rounds it to 1 .. UBound. The
             ' text before the first "#" is never picked.
-            randomNum = CInt(Rnd() * (UBound(tS) - 1) + 1)
-            tText = tS(randomNum)
+            randomNum = CInt(Rnd() * (UBound(transitions) - 1) + 1)
+            transitionText = transitions(randomNum)
 
-            tWords = Split(tText, ",")
+            orders = Split(transitionText, ",")
 
 
             For y = 0 To 8
                 For x = 0 To 8
-                    ' tWords(0) is skipped, and the 81 orders follow row by row.
-                    transitionOrder(x, y) = CInt(tWords(y * 9 + x + 1))
+                    ' orders(0) is skipped, and the 81 orders follow row by row.
+                    transitionOrder(x, y) = CInt(orders(y * 9 + x + 1))
                 Next x
             Next y
         Catch

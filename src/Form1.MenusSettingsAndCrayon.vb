@@ -444,7 +444,7 @@ Partial Public Class Form1
                     If notInRow(y, z) Then
                         If notInCol(x, z) Then
                             If notInBlock(x, y, z) Then
-                                'Turn on crayon mark
+                                'Turn on pencil mark
                                 myGrid.PencilMarks(x, y, z) = True
                             End If
                         End If

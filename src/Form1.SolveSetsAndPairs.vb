@@ -11,7 +11,7 @@ Partial Public Class Form1
     Private Function SolveE() As Boolean
         Dim SolutionFound As String
         Dim i, j, Svalue, k, m, n, p, c, x, q, r As Integer
-        Dim row As String
+        Dim symbol As String
         Dim ans As String
         Dim UnitFlag As Boolean
         Dim Scell(,) As Integer
@@ -31,10 +31,10 @@ Partial Public Class Form1
             For i = 0 To GWmin1
                 n = Cell(i, j, 0)
                 For Svalue = 1 To Len(Grid(n))
-                    row = Mid(Grid(n), Svalue, 1)
+                    symbol = Mid(Grid(n), Svalue, 1)
                     ' m runs 1 to GWidth for a symbol in BString. A character not found gives 0,
                     ' and row 0 is never read by the x loop below.
-                    m = InStr(BString, row)
+                    m = InStr(BString, symbol)
                     Scell(m, 0) = Scell(m, 0) + 1
                     If Scell(m, 0) < 5 Then Scell(m, Scell(m, 0)) = n
                 Next Svalue
@@ -164,8 +164,8 @@ Partial Public Class Form1
             For j = 0 To GWmin1
                 n = Cell(i, j, 0)
                 For Svalue = 1 To Len(Grid(n))
-                    row = Mid(Grid(n), Svalue, 1)
-                    m = InStr(BString, row)
+                    symbol = Mid(Grid(n), Svalue, 1)
+                    m = InStr(BString, symbol)
                     Scell(m, 0) = Scell(m, 0) + 1
                     If Scell(m, 0) < 5 Then Scell(m, Scell(m, 0)) = n
                 Next Svalue
@@ -271,8 +271,8 @@ Partial Public Class Form1
             For j = 0 To GWmin1
                 n = Cell(i, j, 1)
                 For Svalue = 1 To Len(Grid(n))
-                    row = Mid(Grid(n), Svalue, 1)
-                    m = InStr(BString, row)
+                    symbol = Mid(Grid(n), Svalue, 1)
+                    m = InStr(BString, symbol)
                     Scell(m, 0) = Scell(m, 0) + 1
                     If Scell(m, 0) < 5 Then Scell(m, Scell(m, 0)) = n
                 Next Svalue

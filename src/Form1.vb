@@ -829,13 +829,13 @@ Partial Public Class Form1
     ' Vars to Create/Solve Puzzle.
     ''''''''''''''''''''''''''''''''''''''''
     Private StartGrid() As String   'Solved grid. Also Start of Create game
-    Public Grid() As String         'Most puzzleGridToEditable solution
-    Public MethUsed() As Integer    'Most puzzleGridToEditable solution
+    Public Grid() As String         'Candidates left at each position
+    Public MethUsed() As Integer    'Count of method changes, last method used
     Public UsedMeth As String       'String of Meths used for most puzzle diffic
     ''' <summary>
     ''' TPoints is a Long, and BuTPoints below matches it so a restore can't narrow the value.
     ''' </summary>
-    Public TPoints As Long          'Most puzzleGridToEditable solution
+    Public TPoints As Long          'Difficulty points of the solution
     Private HintOn As Boolean       'Toggle to get hint when solving
     Private GotHint As Boolean      'If hint successful MarkClues omitted
     Private ToGo As Integer         'Stop solving routine at 0

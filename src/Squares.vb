@@ -86,8 +86,8 @@ Public Class Squares
     Public Function getSquare(ByVal x As Integer, ByVal y As Integer) As Bitmap
         Return SquaresArray(x, y)
     End Function
-    Public Function getPencilMark(ByVal z As Integer, ByVal squareY As Integer, ByVal isBackgroundTile As Integer) As Bitmap
-        Return PencilArray(z, squareY, isBackgroundTile)
+    Public Function getPencilMark(ByVal z As Integer, ByVal squareY As Integer, ByVal isMarked As Integer) As Bitmap
+        Return PencilArray(z, squareY, isMarked)
     End Function
     Public Function getCrayonColor() As Color
         ' Taken from the centre pixel of the last tile.
