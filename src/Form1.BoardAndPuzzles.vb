@@ -896,7 +896,6 @@ Partial Public Class Form1
 		' and 8.
 		GWidth = GridSize * GridSize
 		GWmin1 = GWidth - 1
-		Dim numbers As String = "123456789"
 
 		'--- dimension arrays based on real GWidth (since maybe sudoku is 16x16 cells)
 		ReDim Grid(GNum)
@@ -960,13 +959,11 @@ Partial Public Class Form1
 	' Get the Sudokupuzzle specified by Lev(Difficulty) and Key (Number of Puzzle)
 	'********************************************************************************************
 	Function GetField(ByVal Lev As Integer) As String
-		Dim Fname As String
 		Dim Key As Integer
 		Dim retVal As Boolean
 		Dim Val As String
 		Dim ExVals(GWmin1) As Integer        ' holds the real random values for used numbers
 
-		Fname = gamePath + "Sudokubook.sbk"
 		Dim c1, c2 As Integer
 
 		'get new random grid from key 1 - 15

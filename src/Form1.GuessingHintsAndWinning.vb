@@ -13,7 +13,6 @@ Partial Public Class Form1
     Public Function SolveH() As Boolean
         Dim K, j, i2, q, i3, iX As Integer 'counters/ints
         Dim sh As Long, shToGo As Long 'current total points / puzzle position countdown
-        Dim g As Boolean 'for array stuff
         Dim TryGrid(9, GNum) As String 'temp grid to hold guesses
         Dim b As Boolean
         Dim Hint As String
@@ -123,7 +122,7 @@ L02:
     End Function
 
     Private Sub SetGrid(ByVal Position As Integer)
-        Dim j, i, i2, i3 As Integer 'counters
+        Dim i, i2 As Integer 'counters
         Dim sgBox, sgCol, sgRow As Integer 'row and column position
 
         If MethUsed(1) <> 99 Then
@@ -219,13 +218,9 @@ L02:
         ' SM is the solve method
         ' Position is the number of the position solved for
         ' Ext1 - Ext4 are extra pieces of information concerning whatever type of solving was done
-        Dim R As Integer
-        Dim C As Integer
-        Dim RowChar As String
-        Dim PosString As String
         Dim PosValue As String
-        Dim i1, i2 As Integer
-        Dim sRow, sCol, sBox As Integer
+        Dim i1 As Integer
+        Dim sRow, sCol As Integer
         If LastMethod <> SolveMethod And SolveMethod <> 0 Then
             If LastMethod <> 0 Then
                 Print_Contents()
@@ -235,13 +230,10 @@ L02:
             End If
         End If
 
-        ' Rows become letters starting at "A" and columns stay 1-based. Position 11 on a 9-wide
-        ' grid is "B2".
+        ' Rows and columns are 1-based. Position 11 on a 9-wide grid is row 2, column 2.
         sRow = Int((Position - 1) / GWidth) + 1
-        RowChar = Chr(64 + sRow)
 
         sCol = Position - (sRow - 1) * GWidth
-        PosString = RowChar & Trim(Str(sCol))
         PosValue = Grid(Position)
 
         Select Case SM
@@ -693,7 +685,7 @@ L02:
         Dim x, y As Integer
         Dim xP As Integer
         Dim yP As Integer
-        Dim a, b As Integer
+        Dim a As Integer
         Dim imgX, imgY As Integer
 
         For x = 0 To 8

@@ -17,7 +17,6 @@ Partial Public Class Form1
         Dim Scell(,) As Integer
         Dim Setmap(,) As Integer
         Dim targuess As Integer()
-        Dim TC(7) As Integer
         Dim stest As Boolean
         Dim HintCell(GWidth) As String
         Dim HintG(GWidth) As String

@@ -31,7 +31,6 @@ Partial Public Class Form1
         Dim I, C, Temp As Integer
         Dim G, Row As Integer
         Dim Num As String
-        Dim Col As String
         Dim FoundOne As Boolean
         Dim FoundCount(GWidth, 1) As Integer
         Dim X, Y As Integer
@@ -174,7 +173,6 @@ Partial Public Class Form1
         Dim GF() As String
         Dim C3 As Integer
         Dim R As Integer
-        Dim Temp, Row As Integer
         Dim FoundOne As Boolean
 
         SolveMethod = 3
@@ -315,15 +313,13 @@ Partial Public Class Form1
 	''' the box. Returns True on any removal.
 	''' </summary>
 	Private Function SolveD() As Boolean
-		Dim Old_X As Integer
-        Dim R, Q, X, Pos, R2, Y As Integer
+        Dim R, Q, X, Pos, R2 As Integer
 
         SolveMethod = 4
 
         Dim S As String
         Dim I As Integer
         Dim Temp As Integer
-        Dim C As Integer
         Dim Row As Integer
         Dim Col As Integer
         Dim G As Integer
