@@ -348,12 +348,12 @@ Partial Public Class Form1
 
 				If mySettings.boldOriginalGame Then
 					If Not myGrid.BoardPosIsEditable(x, y) Then
-						alt = 2
+						alt = BOLD_DEF
 					End If
 				End If
 				If mySettings.boldSelected Then
 					If myGrid.Board(x, y) = selected Then
-						alt = 2
+						alt = BOLD_DEF
 					End If
 				End If
 
@@ -674,8 +674,8 @@ Partial Public Class Form1
 	Private Sub mnuBeginner_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuBeginner.Click
 		' Each menu handler must pass the number that updateLevelChecked maps to its own menu
 		' item; Beginner is 0.
-		updateLevelChecked(0)
-		createNewGrid(0)
+		updateLevelChecked(diff_level.beginner)
+		createNewGrid(diff_level.beginner)
 	End Sub '**** SUB MnuBeginner_Click****
 
 	'********************************************************************************************
@@ -794,21 +794,21 @@ Partial Public Class Form1
 		mnuHardest.Checked = False
 		' Levels 0 to 7 match the eight menu items; any other value leaves all of them unchecked.
 		Select Case level
-			Case 0
+			Case diff_level.beginner
 				mnuBeginner.Checked = True
-			Case 1
+			Case diff_level.easy
 				mnuEasy.Checked = True
-			Case 2
+			Case diff_level.mild
 				mnuMild.Checked = True
-			Case 3
+			Case diff_level.moderate
 				mnuModerate.Checked = True
-			Case 4
+			Case diff_level.difficult
 				mnuDifficult.Checked = True
-			Case 5
+			Case diff_level.hard
 				mnuHard.Checked = True
-			Case 6
+			Case diff_level.harder
 				mnuHarder.Checked = True
-			Case 7
+			Case diff_level.hardest
 				mnuHardest.Checked = True
 
 		End Select
@@ -991,8 +991,8 @@ Partial Public Class Form1
 		For c1 = 0 To GWmin1
 			' The puzzle file writes each digit as one of the nine letters starting at Chr(72),
 			' and empty cells as x. Each letter becomes the digit at position ExVals(c1) of
-			' "123456789", so the same puzzle comes out with its digits relabeled.
-			Val = Replace(Val, Chr(72 + c1), Mid("123456789", ExVals(c1), 1))
+			' BString, so the same puzzle comes out with its digits relabeled.
+			Val = Replace(Val, Chr(72 + c1), Mid(BString, ExVals(c1), 1))
 		Next c1
 		Val = Replace(Val, "x", "0")
 		Return (Val)

@@ -804,10 +804,10 @@ L02:
             Case 3
                 ' A level unlocks only when the player wins at the highest unlocked level, and
                 ' unlocking stops at 7.
-                If myGrid.Level = mySettings.highestLevel And mySettings.highestLevel < 7 Then
+                If myGrid.Level = mySettings.highestLevel And mySettings.highestLevel < diff_level.hardest Then
                     mySettings.highestLevel += 1
                     MsgBox("Congratulations! You've unlocked a higher difficulty level!")
-                    If mySettings.highestLevel = 7 Then
+                    If mySettings.highestLevel = diff_level.hardest Then
                         MsgBox("You've unlocked the hardest difficulty level! That's very impressive. You truly are a SuDoku master. There's a few things you should know about the 'hardest' level before you attempt to play one. These SuDoku's will require guessing, meaning there may be multiple solutions. Any of these correct solutions will be counted as a win.")
                         MsgBox("Also, you won't be able to solve it by pure logic. This means it's not a 'true' sudoku, but some people enjoy the challenge of dealing with multiple solutions. If you prefer 'true' SuDoku's, please stick with the 'harder' difficulty level. Otherwise, good luck with the 'hardest' ones!")
                     End If

@@ -220,7 +220,7 @@ Partial Public Class Form1
             'update board
             updatePicBoard(True)
         Catch
-            myGrid = New Grid(0)
+            myGrid = New Grid(diff_level.beginner)
             updateLevelChecked(myGrid.Level)
 
             updatePicBoard(True)
