@@ -453,7 +453,7 @@ Partial Public Class Form1
 
 		' compare the current entry against the cheat code
 		If x = CInt(cheatCode.Substring(cheatAttempt.Length, 1)) Then
-			cheatAttempt &= CStr(x)
+			cheatAttempt &= x
 		Else
 			cheatAttempt = ""
 		End If

@@ -12,7 +12,7 @@ Partial Public Class Form1
     'guessing algorithms
     Public Function SolveH() As Boolean
         Dim K, j, i2, q, i3, iX As Integer 'counters/ints
-        Dim sh As Long, shToGo As Long 'current total points / puzzle position countdown
+        Dim sh As Long, shToGo As Integer 'current total points / puzzle position countdown
         Dim TryGrid(9, GNum) As String 'temp grid to hold guesses
         Dim b As Boolean
         Dim Hint As String
@@ -52,7 +52,7 @@ L01:    K = 1
                 ' SetGrid changes TPoints and ToGo while propagating a guess, so both are reset
                 ' after every branch.
                 TPoints = sh
-                ToGo = Int(shToGo)
+                ToGo = shToGo
                 K = K + 1
             Else
                 Exit Do
@@ -87,7 +87,7 @@ L01:    K = 1
             Grid(j) = TryGrid(0, j)
         Next j
         TPoints = sh
-        ToGo = Int(shToGo)
+        ToGo = shToGo
         If Hint <> "" Then
             SolveMethod = 8
             If MethUsed(1) <> SolveMethod Then
@@ -118,7 +118,7 @@ L01:    K = 1
         End If
 L02:
         TPoints = sh
-        ToGo = Int(shToGo)
+        ToGo = shToGo
     End Function
 
     Private Sub SetGrid(ByVal Position As Integer)
@@ -656,7 +656,7 @@ L02:
         'get a random index between 0 and number of files - 1
         maxFiles = UBound(winFiles) + 1
         Randomize()
-        fileName = winFiles(CInt(Int(Rnd() * maxFiles))).Name
+        fileName = winFiles(Int(Rnd() * maxFiles)).Name
         filePath = gamePath & "Skin Files/win files/" & fileName
 
         'set it as the scrolling img

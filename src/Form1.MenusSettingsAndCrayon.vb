@@ -479,8 +479,8 @@ Partial Public Class Form1
         Dim i, j As Integer
         ' Int floors the quotient to the block number. For example, x = 7 gives 7/3 = 2.33, block
         ' 2, cells 6 to 8.
-        Dim blockX As Integer = CInt(Int(x / 3))
-        Dim blockY As Integer = CInt(Int(y / 3))
+        Dim blockX As Integer = Int(x / 3)
+        Dim blockY As Integer = Int(y / 3)
         For i = 0 To 2
             For j = 0 To 2
                 Dim cellX As Integer = blockX * 3 + i

@@ -203,7 +203,7 @@ Partial Public Class Form1
                 If Len(GF(T)) = 1 Then
                     ' Box index from the row band and the box column; with GridSize 3, P = 4 and
                     ' GF "2", Y = 1 * 3 + 2 = 5.
-                    Y = Int(P / GridSize) * GridSize + CInt(Int(GF(T)))
+                    Y = Int(P / GridSize) * GridSize + CInt(GF(T))
                     FoundOne = False
                     S = Mid(BString, T, 1)
 
@@ -267,7 +267,7 @@ Partial Public Class Form1
                 If Len(GF(T)) = 1 Then
                     ' Column band plus box row times GridSize; with GridSize 3, P = 7 and GF "1",
                     ' Y = 2 + 1 * 3 = 5.
-                    Y = Int(P / GridSize) + CInt(Int(GF(T))) * GridSize
+                    Y = Int(P / GridSize) + CInt(GF(T)) * GridSize
                     FoundOne = False
                     S = Mid(BString, T, 1)
 
