@@ -5,10 +5,6 @@ Imports System.IO
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    'for highlighting 'mistakes' in the board
-
-    'for the blinking hint
-
     'guessing algorithms
     Public Function SolveH() As Boolean
         Dim K, j, i2, q, i3, iX As Integer 'counters/ints

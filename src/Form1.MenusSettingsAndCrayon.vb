@@ -2,8 +2,6 @@ Imports System.Drawing, System.Drawing.Imaging, System.Threading, System.Math, S
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    'Form level variables
-
     'Function to check if any timers are enabled
     Public Function anyTimersAreEnabled() As Boolean
         ' autoSaveTimer is not among the timers checked here.

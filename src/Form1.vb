@@ -817,13 +817,13 @@ Partial Public Class Form1
     ''' note below.
     ''' </summary>
     Public GWmin1 As Integer      'Gwidth-1
-    Public GNum As Integer        'Number of Grids/Games buffered
+    Public GNum As Integer        'Number of positions on the board
     ''' <summary>
     ''' Cell is the working copy for both solving and generating, so a generate run and a solve run
     ''' share it.
     ''' </summary>
     Public Cell(,,) As Integer    'Game for Solving/Generate
-    Public BString As String      'Board that user sees
+    Public BString As String      'Symbols a position can hold
     Public UseGuessing As Boolean 'T/F during solving/generating process
     ''''''''''''''''''''''''''''''''''''''''
     ' Vars to Create/Solve Puzzle.
